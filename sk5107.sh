@@ -40,7 +40,7 @@ case "${1:-}" in
   test)
     dotnet build tests/SK5107.Tests.vbproj -v q -nologo
     runner=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472)
-    mono "$runner/xunit.console.exe" tests/bin/Debug/net48/SK5107.Tests.dll -noshadow -parallel none
+    mono "$runner/xunit.console.exe" tests/bin/Debug/net48/SK5107.Tests.exe -noshadow -parallel none
     ;;
   start)
     dotnet build src/SK5107.vbproj -v q -nologo

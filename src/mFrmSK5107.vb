@@ -184,6 +184,7 @@ Public Class mFrmSK5107
         mstrCommand = Command()
 
         Call subXml_画面定義_Read() 'Xml画面定義ファイルの読込み
+        If gobjCommDB Is Nothing Then Exit Sub '画面定義エラーで閉じた（FormClosed で解放済み）
 
         gobjSystm.subシステム_Clear_All()                   'Systemクラス データクリア
         gobjSystm.mudtSYSTM(0).mintKAISYA = gintIni会社     '会社コード.NET対応
@@ -211,6 +212,7 @@ Public Class mFrmSK5107
     ''' </summary>
     Private Sub FrmSK5107_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
         Dim I As Integer
+        If gobjCommDB Is Nothing Then Exit Sub '画面定義エラーで Load 中に閉じた
         Dim gFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲
         gFrmプリント範囲 = ModSK5107_Main.gFrmプリント範囲
         AddHandler gFrmプリント範囲.Frmプリント範囲_ShownGo, AddressOf Me.gFrmプリント範囲_ShownGo
