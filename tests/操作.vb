@@ -9,6 +9,8 @@ Public Class 操作
     Private mque手順 As New Queue(Of KeyValuePair(Of Func(Of Boolean), Action))
     Private WithEvents tmr As Timer
     Private mdt期限 As Date
+    Private mctl As New Control
+    Private mbln待ち As Boolean
 
     ''' <summary>子プロセスの入口：操作を仕込んでから SK5107 の Main を呼ぶ。</summary>
     <STAThread>
@@ -27,6 +29,7 @@ Public Class 操作
         AddHandler Application.ThreadException, Sub(s, e) sub失敗(e.Exception.ToString)
         GetType(操作).Assembly.GetTypes().SelectMany(Function(t) t.GetMethods()).First(Function(m) m.DeclaringType.Name & "." & m.Name = strMethod).Invoke(Nothing, {Me})
         mdt期限 = Now.AddSeconds(60)
+        mctl.CreateControl()
         tmr = New Timer With {.Interval = 50}
         tmr.Start()
     End Sub
@@ -39,15 +42,25 @@ Public Class 操作
     Private Sub tmr_Tick(sender As Object, e As EventArgs) Handles tmr.Tick
         If mstr失敗 Is Nothing AndAlso Now > mdt期限 Then sub失敗("時間切れ（残り手順 " & mque手順.Count & "）：" & String.Join(",", 画面一覧()) & " " & メッセージ())
         If Environment.GetEnvironmentVariable("SK5107_TRACE") <> "" Then Console.Error.WriteLine(String.Join(",", 画面一覧()) & " " & メッセージ() & " " & Application.StartupPath)
-        If mque手順.Count = 0 Then Exit Sub
+        If mque手順.Count = 0 OrElse mbln待ち Then Exit Sub
         Dim st = mque手順.Peek
         Try
             If Not st.Key.Invoke() Then Exit Sub
-            mque手順.Dequeue()
-            st.Value.Invoke()
         Catch ex As Exception
             sub失敗(ex.ToString)
+            Exit Sub
         End Try
+        mque手順.Dequeue()
+        mbln待ち = True
+        ' 動作はモーダル画面を開くことがあるので、タイマーの外（メッセージループ）で実行する
+        mctl.BeginInvoke(Sub()
+                             mbln待ち = False
+                             Try
+                                 st.Value.Invoke()
+                             Catch ex As Exception
+                                 sub失敗(ex.ToString)
+                             End Try
+                         End Sub)
     End Sub
 
     Private Sub sub失敗(str As String)
