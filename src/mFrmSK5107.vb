@@ -2284,11 +2284,11 @@ Public Class mFrmSK5107
         For intLoop1 = 0 To gFrmプリント範囲.gFrm店舗選択.mintTenpo_Max - 1
             If gFrmプリント範囲.gFrm店舗選択.mudtTENPO_SET(intLoop1).blnTSEL = True Then
                 intCNT = intCNT + 1
-                ' The 11th selected store stops the loop before it is stored.
+                ' The 11th selected store ends the check before it is stored.
                 If intCNT > 10 Then
                     MsgBox("対象店舗は最大１０店舗です。")
                     FncTENPO_BUMON_CHECK = False
-                    Exit For
+                    Exit Function
                 End If
                 gintTENPO(intCNT) = gFrmプリント範囲.gFrm店舗選択.mudtTENPO_SET(intLoop1).intCd
             End If

@@ -37,11 +37,13 @@ Namespace Frmプリント範囲
             sub結果設定()
         End Sub
 
-        Protected Overrides Sub OnShown(e As EventArgs)
-            For I As Integer = 0 To mblnSel.Length - 1
-                clb一覧.SetItemChecked(I, mblnSel(I))
-            Next
-            MyBase.OnShown(e)
+        Protected Overrides Sub OnVisibleChanged(e As EventArgs)
+            If Me.Visible Then
+                For I As Integer = 0 To mblnSel.Length - 1
+                    clb一覧.SetItemChecked(I, mblnSel(I))
+                Next
+            End If
+            MyBase.OnVisibleChanged(e)
         End Sub
 
         Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)

@@ -85,8 +85,12 @@ Namespace Frm集計明細
             mintTENPO_Free_MAX = 0 : mintBUMON_Free_MAX = 0 : mintSIIRE_Free_MAX = 0 : mintMAKER_Free_MAX = 0 : mintKISETU_Free_MAX = 0
         End Sub
 
-        Protected Overrides Sub OnShown(e As EventArgs)
-            MyBase.OnShown(e)
+        Protected Overrides Sub OnVisibleChanged(e As EventArgs)
+            MyBase.OnVisibleChanged(e)
+            If Me.Visible Then Me.BeginInvoke(New MethodInvoker(AddressOf sub集計))
+        End Sub
+
+        Private Sub sub集計()
             Me.Refresh()
             gblnCancel = False
             Try
