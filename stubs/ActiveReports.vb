@@ -176,7 +176,6 @@ Namespace DataDynamics.ActiveReports
                 bmp.SetResolution(Document.Dpi, Document.Dpi)
                 Using g As Graphics = Graphics.FromImage(bmp)
                     g.Clear(Color.White)
-                    g.PageUnit = GraphicsUnit.Inch
                     g.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
                     For Each ctl As ARControl In hdr.Controls
                         Dim tb As TextBox = TryCast(ctl, TextBox)
@@ -184,12 +183,13 @@ Namespace DataDynamics.ActiveReports
                             tb.Text = If(tb.SummaryRunning = SummaryRunning.All, intPage, intPages).ToString
                         End If
                     Next
-                    sub描画(g, fnc描画内容(hdr), Margin, Margin, Color.Transparent)
-                    Dim sngY As Single = Margin + hdr.Height
+                    sub描画(g, fnc描画内容(hdr), Margin, Margin)
                     For I As Integer = (intPage - 1) * intPerPage To Math.Min(intPage * intPerPage, lstRow.Count) - 1
-                        g.FillRectangle(New SolidBrush(lstColor(I)), Margin, sngY, PageWidth - Margin * 2, dtl.Height)
-                        sub描画(g, lstRow(I), Margin, sngY, lstColor(I))
-                        sngY += dtl.Height
+                        Dim sngY As Single = Margin + hdr.Height + (I Mod intPerPage) * dtl.Height
+                        g.FillRectangle(New SolidBrush(lstColor(I)), Margin * Document.Dpi, sngY * Document.Dpi, (PageWidth - Margin * 2) * Document.Dpi, dtl.Height * Document.Dpi)
+                    Next
+                    For I As Integer = (intPage - 1) * intPerPage To Math.Min(intPage * intPerPage, lstRow.Count) - 1
+                        sub描画(g, lstRow(I), Margin, Margin + hdr.Height + (I Mod intPerPage) * dtl.Height)
                     Next
                 End Using
                 Document.Pages.Add(bmp)
@@ -217,14 +217,16 @@ Namespace DataDynamics.ActiveReports
             Return lst
         End Function
 
-        Private Sub sub描画(g As Graphics, lst As List(Of String()), sngX As Single, sngY As Single, col As Color)
+        ''' <summary>位置（インチ）を Document.Dpi の画素に換算して描く。</summary>
+        Private Sub sub描画(g As Graphics, lst As List(Of String()), sngX As Single, sngY As Single)
+            Dim D As Single = Document.Dpi
             For Each str() As String In lst
                 If str(0) = "L" Then
-                    g.DrawLine(New Pen(Color.Black, 0.01F), sngX + CSng(str(1)), sngY + CSng(str(2)), sngX + CSng(str(3)), sngY + CSng(str(4)))
+                    g.DrawLine(Pens.Black, (sngX + CSng(str(1))) * D, (sngY + CSng(str(2))) * D, (sngX + CSng(str(3))) * D, (sngY + CSng(str(4))) * D)
                 Else
-                    Using fnt As New Font("IPAGothic", CSng(str(6)), GraphicsUnit.Point)
+                    Using fnt As New Font("IPAGothic", CSng(str(6)) * D / 72, GraphicsUnit.Pixel)
                         Dim fmt As New StringFormat With {.Alignment = CType(CInt(str(7)), StringAlignment), .LineAlignment = StringAlignment.Center}
-                        g.DrawString(str(5), fnt, Brushes.Black, New RectangleF(sngX + CSng(str(1)), sngY + CSng(str(2)), CSng(str(3)), CSng(str(4))), fmt)
+                        g.DrawString(str(5), fnt, Brushes.Black, New RectangleF((sngX + CSng(str(1))) * D, (sngY + CSng(str(2))) * D, CSng(str(3)) * D, CSng(str(4)) * D), fmt)
                     End Using
                 End If
             Next
@@ -267,7 +269,8 @@ Namespace DataDynamics.ActiveReports.Document
                 If strPrinterName <> "" Then pd.PrinterSettings.PrinterName = strPrinterName
                 pd.DefaultPageSettings.Landscape = True
                 AddHandler pd.PrintPage, Sub(s, e)
-                                             e.Graphics.DrawImage(Pages(intPage), e.PageBounds)
+                                             Dim rct As Rectangle = e.PageBounds      '横向き（Mono は縦の寸法を返すことがある）
+                                             e.Graphics.DrawImage(Pages(intPage), 0, 0, Math.Max(rct.Width, rct.Height), Math.Min(rct.Width, rct.Height))
                                              intPage += 1
                                              e.HasMorePages = intPage < Pages.Count
                                          End Sub

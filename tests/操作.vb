@@ -11,6 +11,7 @@ Public Class 操作
     Private mdt期限 As Date
     Private mctl As New Control
     Private mbln待ち As Boolean
+    Private Shared mint実行中 As Integer      '実行中（モーダル画面の中を含む）の動作の数
 
     ''' <summary>子プロセスの入口：操作を仕込んでから SK5107 の Main を呼ぶ。</summary>
     <STAThread>
@@ -55,10 +56,13 @@ Public Class 操作
         ' 動作はモーダル画面を開くことがあるので、タイマーの外（メッセージループ）で実行する
         mctl.BeginInvoke(Sub()
                              mbln待ち = False
+                             mint実行中 += 1
                              Try
                                  st.Value.Invoke()
                              Catch ex As Exception
                                  sub失敗(ex.ToString)
+                             Finally
+                                 mint実行中 -= 1
                              End Try
                          End Sub)
     End Sub
@@ -82,8 +86,9 @@ Public Class 操作
         Return ModSK5107_Main.gFrmプリント範囲
     End Function
 
-    ''' <summary>最前面のモーダル画面が T の時 True</summary>
+    ''' <summary>最前面のモーダル画面が T の時 True（範囲画面は前の動作が終わってから）</summary>
     Public Shared Function 表示中(Of T As Form)() As Boolean
+        If GetType(T) Is GetType(Frmプリント範囲.mFrmプリント範囲) AndAlso mint実行中 > 0 Then Return False
         Dim frm = 最前面()
         Return frm IsNot Nothing AndAlso TypeOf frm Is T
     End Function
