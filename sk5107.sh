@@ -20,7 +20,9 @@ pg_ctlcluster 15 main start 2>/dev/null || true
 until pg_isready -q -h localhost; do sleep 1; done
 runuser -u postgres -- psql -q -c "DO \$\$BEGIN IF NOT EXISTS (SELECT FROM pg_roles WHERE rolname = 'nns') THEN CREATE ROLE nns LOGIN PASSWORD 'nns'; END IF; END\$\$;"
 runuser -u postgres -- psql -tAc "SELECT 1 FROM pg_database WHERE datname = 'nns_mate'" | grep -q 1 || runuser -u postgres -- createdb -O nns nns_mate
-PGPASSWORD=nns psql -q -h localhost -U nns nns_mate -f stubs/db/schema.sql -f stubs/db/seed.sql >/dev/null
+export PGPASSWORD=nns
+psql -q -h localhost -U nns nns_mate -c "SELECT 1 FROM systm" >/dev/null 2>&1 ||
+  psql -q -h localhost -U nns nns_mate -f stubs/db/schema.sql -f stubs/db/seed.sql >/dev/null
 
 # CUPS with the cups-pdf printer PDF (output in ~/PDF)
 pgrep -x cupsd >/dev/null || cupsd
