@@ -168,18 +168,18 @@ Namespace Frmプリント範囲
 
         Private Sub sub項目配置(intI As Integer)
             Dim udt As 項目 = gudt項目Data(intI)
+            If intI = 16 Then
+                mstrInitFrom(intI) = udt.mstrInitFrom.Trim
+                mstrInitTo(intI) = udt.mstrInitTo.Trim
+            Else
+                mstrInitFrom(intI) = fnc表示値(intI, udt.mlngInitFrom)
+                mstrInitTo(intI) = fnc表示値(intI, udt.mlngInitTo)
+            End If
             Select Case udt.mintFlag
                 Case 1
                     mlbl項目(intI).Text = udt.mstrName
                     mlbl項目(intI).Location = New Point(20, udt.mintPosY + 3)
                     mlbl項目(intI).Visible = True
-                    If intI = 16 Then
-                        mstrInitFrom(intI) = udt.mstrInitFrom.Trim
-                        mstrInitTo(intI) = udt.mstrInitTo.Trim
-                    Else
-                        mstrInitFrom(intI) = fnc表示値(intI, udt.mlngInitFrom)
-                        mstrInitTo(intI) = fnc表示値(intI, udt.mlngInitTo)
-                    End If
                     mtxtFrom(intI).Location = New Point(udt.mintPosX, udt.mintPosY)
                     mtxtFrom(intI).TabIndex = udt.mintIndex
                     mtxtFrom(intI).Visible = True

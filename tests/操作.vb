@@ -42,7 +42,6 @@ Public Class 操作
 
     Private Sub tmr_Tick(sender As Object, e As EventArgs) Handles tmr.Tick
         If mstr失敗 Is Nothing AndAlso Now > mdt期限 Then sub失敗("時間切れ（残り手順 " & mque手順.Count & "）：" & String.Join(",", 画面一覧()) & " " & メッセージ())
-        If Environment.GetEnvironmentVariable("SK5107_TRACE") <> "" Then Console.Error.WriteLine(String.Join(",", 画面一覧()) & " " & メッセージ() & " " & Application.StartupPath)
         If mque手順.Count = 0 OrElse mbln待ち Then Exit Sub
         Dim st = mque手順.Peek
         Try
