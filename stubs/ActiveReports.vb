@@ -10,7 +10,6 @@ Namespace DataDynamics.ActiveReports
 
     Public Enum SummaryRunning
         None = 0
-        Group = 1
         All = 2
     End Enum
 
@@ -90,9 +89,9 @@ Namespace DataDynamics.ActiveReports
         Public Event FetchData(ByVal sender As Object, ByVal eArgs As FetchEventArgs)
         Public ReadOnly Property Fields As New FieldCollection
         Public ReadOnly Property Document As New Global.DataDynamics.ActiveReports.Document.Document
-        Public PageWidth As Single = 11.69F
-        Public PageHeight As Single = 8.27F
-        Public Margin As Single = 0.4F
+        Private Const PageWidth As Single = 11.69F     'A4 横（インチ）
+        Private Const PageHeight As Single = 8.27F
+        Private Const Margin As Single = 0.4F
         Private mdicSection As New Dictionary(Of String, Section)
         Private mlstSection As New List(Of Section)
 

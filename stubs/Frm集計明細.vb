@@ -5,13 +5,11 @@ Imports System.Data.OracleClient
 
 ''' <summary>基本項目の添字</summary>
 Public Enum oraindex集計項目
-    intHIZUKE = 1
     intTENPO_intTENPO_CD = 3
     intBUMON_BUMON_CD = 6
     intSIIRE_SIIRE_CD = 7
     intMAKER_MAKER_CD = 8
     int季節コード_SEASON_CD = 29
-    int店頭投入日 = 35
 End Enum
 
 Namespace Frm集計明細
@@ -48,7 +46,6 @@ Namespace Frm集計明細
         Public gPara基本(40) As 基本項目
         Public gPara取得(60) As 取得項目
         Public gPara明細(12) As 明細項目
-        Public gParaソート(5) As ソート項目
         Public gParaヒント(9) As ヒント項目
         Public gudtOutTable_1 As New DataTable
 
@@ -76,7 +73,7 @@ Namespace Frm集計明細
             gintBaraType = 0
             gblnFrmDisp = False
             gintTanaDate = 0
-            ReDim gPara基本(40), gPara取得(60), gPara明細(12), gParaソート(5), gParaヒント(9)
+            ReDim gPara基本(40), gPara取得(60), gPara明細(12), gParaヒント(9)
             For I As Integer = 0 To 40
                 gPara基本(I).intGroup = -1
             Next
