@@ -31,6 +31,11 @@ Public Class 範囲画面Tests
         op.手順(Function() 操作.表示中(Of Frmプリント範囲.mFrmプリント範囲)(),
                 Sub()
                     Assert.Equal("自由選択（1件）", 操作.選択ボタン(6).Text)
+                    操作.範囲画面.txtレポートFrom.Focus()
+                    操作.選択ボタン(6).Focus()              '２回目は読込まない（一覧は開かない）
+                End Sub)
+        op.手順(Function() 操作.表示中(Of Frmプリント範囲.mFrmプリント範囲)(),
+                Sub()
                     操作.入力(操作.範囲画面.txt日付From, "2026/13/45")
                     操作.選択ボタン(6).Focus()
                     Assert.True(操作.範囲画面.mblnERR_On)
@@ -41,6 +46,7 @@ Public Class 範囲画面Tests
         op.手順(Function() 操作.表示中(Of Frmプリント範囲.mFrm店舗選択)(),
                 Sub()
                     Assert.Equal("0000/00/00", 操作.範囲画面.txt日付From.Text)
+                    Assert.DoesNotContain(gFrmプリント範囲.gFrm店舗選択.mudtTENPO_SET, Function(t) t.blnTSEL)
                     Assert.Equal("99", 操作.範囲画面.txtレポートFrom.Text)
                     操作.選択(3)
                 End Sub)
