@@ -55,7 +55,7 @@ Public Class 帳票Tests
     <Fact>
     Public Sub F6で既定のプリンターに印字する()
         Dim r = 集計Tests.データ準備()
-        Dim strOut As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+        Dim strOut As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")      'cups-pdf の出力先
         Directory.CreateDirectory(strOut)
         Dim intMae As Integer = Directory.GetFiles(strOut).Length
         r.実行("帳票Tests.F6操作")
