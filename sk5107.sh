@@ -26,7 +26,7 @@ psql -q -h localhost -U nns nns_mate -c "SELECT 1 FROM systm" >/dev/null 2>&1 ||
 
 # CUPS with the cups-pdf printer PDF (output in ~/PDF)
 pgrep -x cupsd >/dev/null || cupsd
-until lpstat -r >/dev/null 2>&1; do sleep 1; done
+until lpstat -r 2>/dev/null | grep -q "is running"; do sleep 1; done
 lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -v cups-pdf:/ -E -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd
 lpadmin -d PDF
 
