@@ -15,7 +15,6 @@ Namespace DataDynamics.ActiveReports
 
     ''' <summary>レイアウト上の部品（位置はインチ）</summary>
     Public MustInherit Class ARControl
-        Public Name As String
         Public DataField As String = ""
         Public Property Left As Single
         Public Top, Width, Height As Single
@@ -93,7 +92,6 @@ Namespace DataDynamics.ActiveReports
         Private Const PageHeight As Single = 8.27F
         Private Const Margin As Single = 0.4F
         Private mdicSection As New Dictionary(Of String, Section)
-        Private mlstSection As New List(Of Section)
 
         Public ReadOnly Property Sections(strName As String) As Section
             Get
@@ -129,7 +127,6 @@ Namespace DataDynamics.ActiveReports
                             ctl = New TextBox With {.SummaryType = xCtl.GetAttribute("SummaryType"), _
                             .SummaryRunning = If(xCtl.GetAttribute("SummaryRunning") = "All", SummaryRunning.All, SummaryRunning.None)}
                     End Select
-                    ctl.Name = xCtl.GetAttribute("Name")
                     ctl.DataField = xCtl.GetAttribute("DataField")
                     ctl.Text = xCtl.GetAttribute("Text")
                     ctl.Left = fncInch(xCtl, "Left") : ctl.Top = fncInch(xCtl, "Top")
@@ -141,7 +138,6 @@ Namespace DataDynamics.ActiveReports
                     sec.Controls.Add(ctl)
                 Next
                 mdicSection(sec.Name) = sec
-                mlstSection.Add(sec)
             Next
         End Sub
 
@@ -152,8 +148,8 @@ Namespace DataDynamics.ActiveReports
 
         ''' <summary>DataInitialize → FetchData（EOFまで）→ Detail.Format、ページ割付と描画。</summary>
         Public Sub Run()
-            Dim hdr As Section = mlstSection.Find(Function(s) TypeOf s Is PageHeader)
-            Dim dtl As Detail = mlstSection.Find(Function(s) TypeOf s Is Detail)
+            Dim hdr As Section = mdicSection.Values.First(Function(s) TypeOf s Is PageHeader)
+            Dim dtl As Detail = mdicSection.Values.First(Function(s) TypeOf s Is Detail)
             Dim lstRow As New List(Of List(Of String()))
             Dim lstColor As New List(Of Color)
             RaiseEvent DataInitialize(Me, EventArgs.Empty)
