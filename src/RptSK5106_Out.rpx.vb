@@ -739,9 +739,9 @@ Public Class RptSK5107_Out
                         End If
                         dtbTitle.Rows.Add(dtbrow)
                     End If
-                    ' Flag 10 adds a row holding a fixed text in place of a range. This item can
+                    ' Flag 10 or 11 adds a row holding a fixed text in place of a range. This item can
                     ' therefore add two rows when its store row was also added above.
-                    If (mFrmプリント範囲.gudt項目Data(i).mintFlag = 10) Or (mFrmプリント範囲.gudt項目Data(i).mintFlag = 10) Then
+                    If (mFrmプリント範囲.gudt項目Data(i).mintFlag = 10) Or (mFrmプリント範囲.gudt項目Data(i).mintFlag = 11) Then
                         intJ = intJ + 1
                         dtbrow = dtbTitle.NewRow
 

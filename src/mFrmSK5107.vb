@@ -2144,7 +2144,7 @@ Public Class mFrmSK5107
                             ' for printing, 3 for PDF.
                             gintPrintType = 1
                             Call gWk印刷frm.ShowDialog()     ' Filenameが取れない
-
+                            gWk印刷frm.Dispose()
                             gWk印刷frm = Nothing
                         End If
                     End If
@@ -2171,6 +2171,7 @@ Public Class mFrmSK5107
                             gFrmプリント範囲.CntFP.Refresh()
 
                             Call gWk印刷frm.ShowDialog()     ' Filenameが取れない
+                            gWk印刷frm.Dispose()
                             gWk印刷frm = Nothing
                             With gobjCommDB
                                 If .FncGET_MSG(25, 25) = True Then
@@ -2203,6 +2204,7 @@ Public Class mFrmSK5107
                             If cntPDF = 0 Then
                                 gintPrintType = 3
                                 Call gWk印刷frm.ShowDialog()     ' Filenameが取れない
+                                gWk印刷frm.Dispose()
                                 gWk印刷frm = Nothing
                             End If
 
@@ -2276,9 +2278,9 @@ Public Class mFrmSK5107
         FncTENPO_BUMON_CHECK = True
         intCNT = 0
         ' Indices 1 to 12 hold up to 10 stores plus 99998 and 99999, matching the twelve TENPO
-        ' columns of gdtbMain.
+        ' columns of gdtbMain. Items have no limit: every listed item plus 9998 and 9999 fits.
         ReDim gintTENPO(12)
-        ReDim gintBUMON(100)
+        ReDim gintBUMON(gFrmプリント範囲.gFrm部門選択.mintBumon_Max + 2)
 
         intCNT = 0
         For intLoop1 = 0 To gFrmプリント範囲.gFrm店舗選択.mintTenpo_Max - 1

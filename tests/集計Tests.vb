@@ -67,13 +67,15 @@ Public Class 集計Tests
     End Sub
 
     <Fact>
-    Public Sub 店舗なし_十一店舗_アイテムなし_保存中止()
+    Public Sub 店舗なし_十一店舗_アイテムなし_百アイテム保存中止()
         Dim r = データ準備()
         Try
             起動.SQL("INSERT INTO tenpom SELECT g, '店' || g FROM generate_series(4, 11) g")
+            起動.SQL("INSERT INTO bumonm SELECT g, 'アイテム' || g FROM generate_series(100, 198) g")
             r.実行("集計Tests.エラー操作")
         Finally
             起動.SQL("DELETE FROM tenpom WHERE tenpo_cd BETWEEN 4 AND 11")
+            起動.SQL("DELETE FROM bumonm WHERE bumon_cd BETWEEN 100 AND 198")
         End Try
         Assert.Equal({"期待.csv"}, Directory.GetFiles(r.mstrDir, "*.csv").Select(AddressOf Path.GetFileName))
     End Sub
@@ -103,7 +105,7 @@ Public Class 集計Tests
         op.手順(Function() 操作.表示中(Of Frmプリント範囲.mFrmプリント範囲)(), Sub() 操作.キー(8))
         メッセージ確認(op, "部門が設定されていません。")
         op.手順(Function() 操作.表示中(Of Frmプリント範囲.mFrmプリント範囲)(), Sub() 操作.選択ボタン(6).PerformClick())
-        op.手順(Function() 操作.表示中(Of Frmプリント範囲.mFrm部門選択)(), Sub() 操作.選択(10))
+        op.手順(Function() 操作.表示中(Of Frmプリント範囲.mFrm部門選択)(), Sub() 操作.選択(Enumerable.Range(100, 99).Append(10).ToArray))
         Dim lstMsg As New List(Of String)
         op.手順(Function() 操作.表示中(Of Frmプリント範囲.mFrmプリント範囲)(),
                 Sub()
