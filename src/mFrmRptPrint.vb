@@ -8,11 +8,11 @@ Public Class mFrmRptPrint
         Me.Text = gstrPGMID & Replace(Replace(gHeaderTitle, "　", ""), " ", "")
         Me.Controls.Add(gcntFP)
         gcntFP.mcntFP_Init()
-        gcntFP.mcntFPintF_FUNC(1) = True
-        gcntFP.mcntFPstrL_NAME(1) = "F1"
-        gcntFP.mcntFPstrB_NAME(1) = "終了"
-        gcntFP.mcntFPcolBColor(1) = System.Drawing.Color.LightCoral
-        gcntFP.mcntFPcolFColor(1) = System.Drawing.Color.Black
+        gcntFP.mcntFPintF_FUNC(C_F終了) = True
+        gcntFP.mcntFPstrL_NAME(C_F終了) = "F1"
+        gcntFP.mcntFPstrB_NAME(C_F終了) = "終了"
+        gcntFP.mcntFPcolBColor(C_F終了) = System.Drawing.Color.LightCoral
+        gcntFP.mcntFPcolFColor(C_F終了) = System.Drawing.Color.Black
         gcntFP.cntsubFP_Disp(1)
         AddHandler gcntFP.FkeyClick, AddressOf gcntFP_FkeyClick
     End Sub

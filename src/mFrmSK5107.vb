@@ -276,46 +276,46 @@ Public Class mFrmSK5107
         gFrmプリント範囲.CntFP.mcntFPintF_FUNC(0) = True    'Ｆキー無
 
         '答　　F1　　　終了
-        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(1) = True
-        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(1) = "F1"
-        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(1) = "終了"
-        gFrmプリント範囲.CntFP.mcntFPcolBColor(1) = System.Drawing.Color.LightCoral
-        gFrmプリント範囲.CntFP.mcntFPcolFColor(1) = System.Drawing.Color.Black
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(C_F終了) = True
+        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(C_F終了) = "F1"
+        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(C_F終了) = "終了"
+        gFrmプリント範囲.CntFP.mcntFPcolBColor(C_F終了) = System.Drawing.Color.LightCoral
+        gFrmプリント範囲.CntFP.mcntFPcolFColor(C_F終了) = System.Drawing.Color.Black
 
         '答　　F3　　　中止
-        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(3) = False
-        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(3) = "F3"
-        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(3) = "中止"
-        gFrmプリント範囲.CntFP.mcntFPcolBColor(3) = System.Drawing.Color.LightPink
-        gFrmプリント範囲.CntFP.mcntFPcolFColor(3) = System.Drawing.Color.Red
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(C_F中止) = False
+        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(C_F中止) = "F3"
+        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(C_F中止) = "中止"
+        gFrmプリント範囲.CntFP.mcntFPcolBColor(C_F中止) = System.Drawing.Color.LightPink
+        gFrmプリント範囲.CntFP.mcntFPcolFColor(C_F中止) = System.Drawing.Color.Red
 
         '答　　F5　　　表示/取消
-        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(5) = True
-        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(5) = "F5"
-        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(5) = "表示"
-        gFrmプリント範囲.CntFP.mcntFPcolBColor(5) = gcolB表示
-        gFrmプリント範囲.CntFP.mcntFPcolFColor(5) = gcolF表示
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(C_F印刷) = True
+        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(C_F印刷) = "F5"
+        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(C_F印刷) = "表示"
+        gFrmプリント範囲.CntFP.mcntFPcolBColor(C_F印刷) = gcolB表示
+        gFrmプリント範囲.CntFP.mcntFPcolFColor(C_F印刷) = gcolF表示
 
         '答　　F6　印字
-        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(6) = True
-        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(6) = "F6"
-        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(6) = "即印字"
-        gFrmプリント範囲.CntFP.mcntFPcolBColor(6) = gcolB即印字
-        gFrmプリント範囲.CntFP.mcntFPcolFColor(6) = gcolF即印字
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(C_F即印刷) = True
+        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(C_F即印刷) = "F6"
+        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(C_F即印刷) = "即印字"
+        gFrmプリント範囲.CntFP.mcntFPcolBColor(C_F即印刷) = gcolB即印字
+        gFrmプリント範囲.CntFP.mcntFPcolFColor(C_F即印刷) = gcolF即印字
 
         '答　　F7　ＰＤＦ出力
-        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(7) = True
-        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(7) = "F7"
-        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(7) = "ＰＤＦ"
-        gFrmプリント範囲.CntFP.mcntFPcolBColor(7) = gcolBＰＤＦ
-        gFrmプリント範囲.CntFP.mcntFPcolFColor(7) = gcolFＰＤＦ
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(C_FＰＤＦ) = True
+        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(C_FＰＤＦ) = "F7"
+        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(C_FＰＤＦ) = "ＰＤＦ"
+        gFrmプリント範囲.CntFP.mcntFPcolBColor(C_FＰＤＦ) = gcolBＰＤＦ
+        gFrmプリント範囲.CntFP.mcntFPcolFColor(C_FＰＤＦ) = gcolFＰＤＦ
 
         '答　　F8　ＣＳＶ書出
-        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(8) = True
-        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(8) = "F8"
-        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(8) = "ＣＳＶ"
-        gFrmプリント範囲.CntFP.mcntFPcolBColor(8) = gcolBＣＳＶ
-        gFrmプリント範囲.CntFP.mcntFPcolFColor(8) = gcolFＣＳＶ
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(C_FＣＳＶ) = True
+        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(C_FＣＳＶ) = "F8"
+        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(C_FＣＳＶ) = "ＣＳＶ"
+        gFrmプリント範囲.CntFP.mcntFPcolBColor(C_FＣＳＶ) = gcolBＣＳＶ
+        gFrmプリント範囲.CntFP.mcntFPcolFColor(C_FＣＳＶ) = gcolFＣＳＶ
 
 
         '答　　F9　　　再分析
@@ -326,24 +326,24 @@ Public Class mFrmSK5107
         gFrmプリント範囲.CntFP.mcntFPcolFColor(9) = gcolFＣＳＶ
 
         '答　　F12　　　実行
-        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(12) = False
-        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(12) = "F12"
-        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(12) = "実行"
-        gFrmプリント範囲.CntFP.mcntFPcolBColor(12) = System.Drawing.Color.White
-        gFrmプリント範囲.CntFP.mcntFPcolFColor(12) = System.Drawing.Color.Black
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(C_F実行) = False
+        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(C_F実行) = "F12"
+        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(C_F実行) = "実行"
+        gFrmプリント範囲.CntFP.mcntFPcolBColor(C_F実行) = System.Drawing.Color.White
+        gFrmプリント範囲.CntFP.mcntFPcolFColor(C_F実行) = System.Drawing.Color.Black
 
         '答　　SF1F担当者
-        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(13) = False
-        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(13) = "F1 "
-        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(13) = "担当者"
-        gFrmプリント範囲.CntFP.mcntFPcolBColor(13) = System.Drawing.Color.LightGray
-        gFrmプリント範囲.CntFP.mcntFPcolFColor(13) = System.Drawing.Color.Black
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(C_F担当) = False
+        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(C_F担当) = "F1 "
+        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(C_F担当) = "担当者"
+        gFrmプリント範囲.CntFP.mcntFPcolBColor(C_F担当) = System.Drawing.Color.LightGray
+        gFrmプリント範囲.CntFP.mcntFPcolFColor(C_F担当) = System.Drawing.Color.Black
         '答　　F5　設定
-        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(17) = False
-        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(17) = "F5 "
-        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(17) = "設定"
-        gFrmプリント範囲.CntFP.mcntFPcolBColor(17) = System.Drawing.Color.LightGray
-        gFrmプリント範囲.CntFP.mcntFPcolFColor(17) = System.Drawing.Color.Black
+        gFrmプリント範囲.CntFP.mcntFPintF_FUNC(C_F設定) = False
+        gFrmプリント範囲.CntFP.mcntFPstrL_NAME(C_F設定) = "F5 "
+        gFrmプリント範囲.CntFP.mcntFPstrB_NAME(C_F設定) = "設定"
+        gFrmプリント範囲.CntFP.mcntFPcolBColor(C_F設定) = System.Drawing.Color.LightGray
+        gFrmプリント範囲.CntFP.mcntFPcolFColor(C_F設定) = System.Drawing.Color.Black
 
         ' Copies the enable flags of keys 1 to 24. The lines after the loop override some of them:
         ' F3, 13 and 17 become enabled, and F12 stays disabled.
@@ -357,15 +357,15 @@ Public Class mFrmSK5107
         gFrmプリント範囲.CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "00000")
         gFrmプリント範囲.CntHP.mcntHP_Disp()
 
-        gFrmプリント範囲.Fkey(1) = True
-        gFrmプリント範囲.Fkey(3) = True
-        gFrmプリント範囲.Fkey(5) = True
-        gFrmプリント範囲.Fkey(6) = True
-        gFrmプリント範囲.Fkey(7) = True
-        gFrmプリント範囲.Fkey(8) = True
-        gFrmプリント範囲.Fkey(12) = False
-        gFrmプリント範囲.Fkey(13) = True
-        gFrmプリント範囲.Fkey(17) = True
+        gFrmプリント範囲.Fkey(C_F終了) = True
+        gFrmプリント範囲.Fkey(C_F中止) = True
+        gFrmプリント範囲.Fkey(C_F印刷) = True
+        gFrmプリント範囲.Fkey(C_F即印刷) = True
+        gFrmプリント範囲.Fkey(C_FＰＤＦ) = True
+        gFrmプリント範囲.Fkey(C_FＣＳＶ) = True
+        gFrmプリント範囲.Fkey(C_F実行) = False
+        gFrmプリント範囲.Fkey(C_F担当) = True
+        gFrmプリント範囲.Fkey(C_F設定) = True
         gFrmプリント範囲.subFkey_Function()
 
         Call subCommand_処理()
@@ -2119,20 +2119,20 @@ Public Class mFrmSK5107
             .CntFP.cntsubFP_Disp(5)
         End With
         Select Case e
-            Case 17     '設定
+            Case C_F設定     '設定
                 Dim fSet As FrmSK5107_設定
                 fSet = New FrmSK5107_設定
 
                 fSet.ShowDialog()
                 fSet = Nothing
                 gFrmプリント範囲.CntFP.cntsubFP_Disp(1) 'ファンクションパネル項目表示
-            Case 1      '終了
+            Case C_F終了      '終了
                 ' The operator number entered on the range form is copied back so that FormClosed
                 ' writes it to the settings.
                 glngIni担当者 = gFrmプリント範囲.glngIni担当者
                 gFrmプリント範囲.Close()
                 Me.Close()
-            Case 5      '表示
+            Case C_F印刷      '表示
                 If fnc実行条件チェック() Then
                     If Fncデータ取得実行() Then
                         If gdtbMain.Rows.Count = 0 Then
@@ -2150,7 +2150,7 @@ Public Class mFrmSK5107
                     End If
                 End If
 
-            Case 6      '印字
+            Case C_F即印刷      '印字
                 If fnc実行条件チェック() Then
                     If Fncデータ取得実行() Then
                         If gdtbMain.Rows.Count = 0 Then
@@ -2184,7 +2184,7 @@ Public Class mFrmSK5107
                     End If
                 End If
 
-            Case 7      'PDF出力
+            Case C_FＰＤＦ      'PDF出力
                 If fnc実行条件チェック() Then
                     If Fncデータ取得実行() Then
                         If gdtbMain.Rows.Count = 0 Then
@@ -2217,7 +2217,7 @@ Public Class mFrmSK5107
                     End If
                 End If
 
-            Case 8      'ＣＳＶ出力
+            Case C_FＣＳＶ      'ＣＳＶ出力
                 If fnc実行条件チェック() Then
                     If Fncデータ取得実行() Then
                         If gdtbMain.Rows.Count = 0 Then
