@@ -201,12 +201,10 @@ Public Class RptSK5107_Out
         ' The line is hidden by default and shown only on KUBN 8 rows, so it is drawn only with
         ' the turnover line.
         LinDetail.Visible = False
-        ' J is always 1, so every caption comes from entry 1 of the header item data,
-        ' mstrHeaderNm1 to mstrHeaderNm8.
-        Dim J As Integer = 1
+        ' Every caption comes from 帳票ヘッダーA, mstrHeaderNm1 to mstrHeaderNm8.
         Select Case intKUBN
             Case 1
-                Fields("KUBN").Value = gudt帳票ヘッダー項目Data(J).mstrHeaderNm1
+                Fields("KUBN").Value = gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm1
                 ' The department name is printed only on the KUBN 1 row; the other rows leave it
                 ' blank, so a department's lines read as one block under its name.
                 Fields("BUMON").Value = gFncBumon_NM_Get(CInt(Row_M.Item("BUMON")))
@@ -216,31 +214,31 @@ Public Class RptSK5107_Out
                 ' shading alternates per department rather than per line.
                 i = i + 1
             Case 2
-                Fields("KUBN").Value = gudt帳票ヘッダー項目Data(J).mstrHeaderNm2
+                Fields("KUBN").Value = gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm2
                 Fields("BUMON").Value = ""
                 SubKingaku_Set(Row_M)
             Case 3
-                Fields("KUBN").Value = gudt帳票ヘッダー項目Data(J).mstrHeaderNm3
+                Fields("KUBN").Value = gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm3
                 Fields("BUMON").Value = ""
                 SubHi_Set(Row_M)
             Case 4
-                Fields("KUBN").Value = gudt帳票ヘッダー項目Data(J).mstrHeaderNm4
+                Fields("KUBN").Value = gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm4
                 Fields("BUMON").Value = ""
                 SubKingaku_Set(Row_M)
             Case 5
-                Fields("KUBN").Value = gudt帳票ヘッダー項目Data(J).mstrHeaderNm5
+                Fields("KUBN").Value = gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm5
                 Fields("BUMON").Value = ""
                 SubHi_Set(Row_M)
             Case 6
-                Fields("KUBN").Value = gudt帳票ヘッダー項目Data(J).mstrHeaderNm6
+                Fields("KUBN").Value = gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm6
                 Fields("BUMON").Value = ""
                 SubHi_Set(Row_M)
             Case 7
-                Fields("KUBN").Value = gudt帳票ヘッダー項目Data(J).mstrHeaderNm7
+                Fields("KUBN").Value = gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm7
                 Fields("BUMON").Value = ""
                 SubKingaku_Set(Row_M)
             Case 8
-                Fields("KUBN").Value = gudt帳票ヘッダー項目Data(J).mstrHeaderNm8
+                Fields("KUBN").Value = gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm8
                 Fields("BUMON").Value = ""
                 SubKaiten_Set(Row_M)
                 LinDetail.Visible = True
@@ -523,7 +521,7 @@ Public Class RptSK5107_Out
 
         Dim j As Integer
         'ラジオボタン
-        j = 2
+        j = C_ラジオ2
         ' Each radio group prints only when its flag is 1. Group 2 goes to lbl11, group 1 to lbl12
         ' and group 3 to lbl13. The text is the group name, two spaces, then the chosen option
         ' name.
@@ -548,7 +546,7 @@ Public Class RptSK5107_Out
                     lbl11.Text = gudtラジオボックス項目Data(j).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(j).mstrchkNm8
             End Select
         End If
-        j = 1
+        j = C_ラジオ1
         If gudtラジオボックス項目Data(j).mintFlag = 1 Then
             lbl12.Visible = True
             Select Case gintRbn1_Type
@@ -570,7 +568,7 @@ Public Class RptSK5107_Out
                     lbl12.Text = gudtラジオボックス項目Data(j).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(j).mstrchkNm8
             End Select
         End If
-        j = 3
+        j = C_ラジオ3
         If gudtラジオボックス項目Data(j).mintFlag = 1 Then
             lbl13.Visible = True
             Select Case gintRbn3_Type
@@ -716,9 +714,9 @@ Public Class RptSK5107_Out
 
         ' Items 1 to 23 are visited in order, but this loop does not decide the print order; that
         ' comes from POSY after sorting.
-        For i = 1 To 23
+        For i = C_店舗 To C_年月日４
             Select Case i
-                Case 1
+                Case C_店舗
 
                     ' The store row is added when its flag is 1, or whenever gintIni処理店舗 is not
                     ' 99999. Only with 99999 are TO and TOFLAG filled; otherwise the row keeps the
@@ -756,7 +754,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 2
+                Case C_年月
                     ' The year-month row depends on whether lbl年月 is visible on the range form,
                     ' not on the item flag.
                     If gFrmプリント範囲.lbl年月.Visible Then
@@ -774,7 +772,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 3
+                Case C_日付
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -793,7 +791,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 4
+                Case C_大分
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -809,7 +807,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 5
+                Case C_分類
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -825,7 +823,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 6
+                Case C_部門
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -856,7 +854,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 7
+                Case C_仕入先
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -885,7 +883,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 8
+                Case C_メーカー
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -914,7 +912,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 9
+                Case C_商品
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -930,7 +928,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 10
+                Case C_得意先
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -946,7 +944,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 11
+                Case C_担当者
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -962,7 +960,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 12
+                Case C_クラス
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -978,7 +976,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 13
+                Case C_委託
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -995,7 +993,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 14
+                Case C_レポート
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -1012,7 +1010,7 @@ Public Class RptSK5107_Out
 
 
                     End If
-                Case 15
+                Case C_レジ
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -1029,7 +1027,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 16
+                Case C_品番
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -1044,7 +1042,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 17
+                Case C_カラー
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -1059,7 +1057,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 18
+                Case C_サイズ
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -1076,7 +1074,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 19
+                Case C_季節
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -1107,7 +1105,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 20
+                Case C_年月日
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -1123,7 +1121,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 21
+                Case C_年月日２
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -1139,7 +1137,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 22
+                Case C_年月日３
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1
@@ -1155,7 +1153,7 @@ Public Class RptSK5107_Out
                         dtbTitle.Rows.Add(dtbrow)
 
                     End If
-                Case 23
+                Case C_年月日４
                     If mFrmプリント範囲.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ = intJ + 1

@@ -371,9 +371,9 @@ Public Class mFrmSK5107
         Call subCommand_処理()
         ' Default choices are set after subCommand_処理 and written into the shared radio data:
         ' sales amount, monthly, and per item.
-        gFrmプリント範囲.gudtラジオボックス項目Data(1).mblnchkNm1_Chk = True        '表示順位：売上額
-        gFrmプリント範囲.gudtラジオボックス項目Data(2).mblnchkNm3_Chk = True     '対象期間：月間
-        gFrmプリント範囲.gudtラジオボックス項目Data(3).mblnchkNm1_Chk = True    '集計単位：アイテム
+        gFrmプリント範囲.gudtラジオボックス項目Data(C_ラジオ1).mblnchkNm1_Chk = True        '表示順位：売上額
+        gFrmプリント範囲.gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm3_Chk = True     '対象期間：月間
+        gFrmプリント範囲.gudtラジオボックス項目Data(C_ラジオ3).mblnchkNm1_Chk = True    '集計単位：アイテム
 
         ' Focus events are ignored until Disp_New_Go sets this flag.
         gbln表示完了 = False
@@ -494,8 +494,8 @@ Public Class mFrmSK5107
     End Sub
 
     ''' <summary>
-    ''' Item indexes 0 to 23 are fixed. Code elsewhere reads them by number, for example 19 for
-    ''' season and 20 for dates, and 0 carries the report title in Memo1.
+    ''' Item indexes 0 to 23 are fixed. Code elsewhere reads them by their names, for example C_季節
+    ''' for season and C_年月日 for dates, and 0 carries the report title in Memo1.
     ''' </summary>
     Private Sub subXml_to_項目Data()
         Dim StrField() As String
@@ -506,102 +506,102 @@ Public Class mFrmSK5107
         Call sub各項目定義変換処理(StrField, 0)
 
         StrField = Split(mXml画面定義.Xml店舗, ",")        '店舗
-        Call sub各項目定義変換処理(StrField, 1)
+        Call sub各項目定義変換処理(StrField, C_店舗)
 
         StrField = Split(mXml画面定義.Xml年月, ",")        '年月
-        Call sub各項目定義変換処理(StrField, 2)
+        Call sub各項目定義変換処理(StrField, C_年月)
 
         StrField = Split(mXml画面定義.Xml日付, ",")        '日付
-        Call sub各項目定義変換処理(StrField, 3)
+        Call sub各項目定義変換処理(StrField, C_日付)
 
         StrField = Split(mXml画面定義.Xml大分類, ",")        '大分類
-        Call sub各項目定義変換処理(StrField, 4)
+        Call sub各項目定義変換処理(StrField, C_大分)
 
         StrField = Split(mXml画面定義.Xml分類, ",")        '分類
-        Call sub各項目定義変換処理(StrField, 5)
+        Call sub各項目定義変換処理(StrField, C_分類)
 
         StrField = Split(mXml画面定義.Xml部門, ",")        '部門
-        Call sub各項目定義変換処理(StrField, 6)
+        Call sub各項目定義変換処理(StrField, C_部門)
 
         StrField = Split(mXml画面定義.Xml仕入先, ",")        '仕入先
-        Call sub各項目定義変換処理(StrField, 7)
+        Call sub各項目定義変換処理(StrField, C_仕入先)
 
         StrField = Split(mXml画面定義.Xmlメーカー, ",")        'メーカー
-        Call sub各項目定義変換処理(StrField, 8)
+        Call sub各項目定義変換処理(StrField, C_メーカー)
 
         StrField = Split(mXml画面定義.Xml商品, ",")        '商品
-        Call sub各項目定義変換処理(StrField, 9)
+        Call sub各項目定義変換処理(StrField, C_商品)
 
         StrField = Split(mXml画面定義.Xml得意先, ",")        '得意先
-        Call sub各項目定義変換処理(StrField, 10)
+        Call sub各項目定義変換処理(StrField, C_得意先)
 
         StrField = Split(mXml画面定義.Xml担当者, ",")        '担当者
-        Call sub各項目定義変換処理(StrField, 11)
+        Call sub各項目定義変換処理(StrField, C_担当者)
 
         StrField = Split(mXml画面定義.Xmlクラス, ",")        'クラス
-        Call sub各項目定義変換処理(StrField, 12)
+        Call sub各項目定義変換処理(StrField, C_クラス)
 
         StrField = Split(mXml画面定義.Xml委託, ",")        '委託
-        Call sub各項目定義変換処理(StrField, 13)
+        Call sub各項目定義変換処理(StrField, C_委託)
 
         StrField = Split(mXml画面定義.Xmlレポート, ",")        'レポート
-        Call sub各項目定義変換処理(StrField, 14)
+        Call sub各項目定義変換処理(StrField, C_レポート)
 
         StrField = Split(mXml画面定義.Xmlレジ, ",")        'レジ
-        Call sub各項目定義変換処理(StrField, 15)
+        Call sub各項目定義変換処理(StrField, C_レジ)
 
         StrField = Split(mXml画面定義.Xml品番, ",")        '品番
-        Call sub各項目定義変換処理(StrField, 16)
+        Call sub各項目定義変換処理(StrField, C_品番)
 
         StrField = Split(mXml画面定義.Xmlカラー, ",")        'カラー
-        Call sub各項目定義変換処理(StrField, 17)
+        Call sub各項目定義変換処理(StrField, C_カラー)
 
         StrField = Split(mXml画面定義.Xmlサイズ, ",")        'サイズ
-        Call sub各項目定義変換処理(StrField, 18)
+        Call sub各項目定義変換処理(StrField, C_サイズ)
 
         StrField = Split(mXml画面定義.Xml季節, ",")        '季節
-        Call sub各項目定義変換処理(StrField, 19)
+        Call sub各項目定義変換処理(StrField, C_季節)
 
         StrField = Split(mXml画面定義.Xml年月日, ",")        '年月日
-        Call sub各項目定義変換処理(StrField, 20)
+        Call sub各項目定義変換処理(StrField, C_年月日)
 
         StrField = Split(mXml画面定義.Xml年月日２, ",")        '年月日２
-        Call sub各項目定義変換処理(StrField, 21)
+        Call sub各項目定義変換処理(StrField, C_年月日２)
 
         StrField = Split(mXml画面定義.Xml年月日３, ",")        '年月日３
-        Call sub各項目定義変換処理(StrField, 22)
+        Call sub各項目定義変換処理(StrField, C_年月日３)
 
         StrField = Split(mXml画面定義.Xml年月日４, ",")        '年月日４
-        Call sub各項目定義変換処理(StrField, 23)
+        Call sub各項目定義変換処理(StrField, C_年月日４)
 
         StrField = Split(mXml画面定義.Xmlチェック1, ",")        'チェック1
-        Call subチェックボックス定義変換処理(StrField, 1)
+        Call subチェックボックス定義変換処理(StrField, C_チェック1)
 
         StrField = Split(mXml画面定義.Xmlチェック2, ",")        'チェック2
-        Call subチェックボックス定義変換処理(StrField, 2)
+        Call subチェックボックス定義変換処理(StrField, C_チェック2)
 
 
         StrField = Split(mXml画面定義.Xmlラジオ1, ",")        'ラジオ1
-        Call subラジオボックス定義変換処理(StrField, 1)
+        Call subラジオボックス定義変換処理(StrField, C_ラジオ1)
 
         StrField = Split(mXml画面定義.Xmlラジオ2, ",")        'ラジオ2
-        Call subラジオボックス定義変換処理(StrField, 2)
+        Call subラジオボックス定義変換処理(StrField, C_ラジオ2)
 
         StrField = Split(mXml画面定義.Xmlラジオ3, ",")        'ラジオ3
-        Call subラジオボックス定義変換処理(StrField, 3)
+        Call subラジオボックス定義変換処理(StrField, C_ラジオ3)
 
 
         StrField = Split(mXml画面定義.Xml帳票ヘッダーA, ",")        '帳票ヘッダーA
-        Call sub帳票ヘッダー項目定義変換処理(StrField, 1)
+        Call sub帳票ヘッダー項目定義変換処理(StrField, C_ヘッダー1)
 
         StrField = Split(mXml画面定義.Xml帳票ヘッダーB, ",")        '帳票ヘッダーB
-        Call sub帳票ヘッダー項目定義変換処理(StrField, 2)
+        Call sub帳票ヘッダー項目定義変換処理(StrField, C_ヘッダー2)
 
         StrField = Split(mXml画面定義.Xml帳票ヘッダーC, ",")        '帳票ヘッダーC
-        Call sub帳票ヘッダー項目定義変換処理(StrField, 3)
+        Call sub帳票ヘッダー項目定義変換処理(StrField, C_ヘッダー3)
 
         StrField = Split(mXml画面定義.Xml帳票ヘッダーD, ",")        '帳票ヘッダーD
-        Call sub帳票ヘッダー項目定義変換処理(StrField, 4)
+        Call sub帳票ヘッダー項目定義変換処理(StrField, C_ヘッダー4)
 
         gstrPrinterNm = mXml画面定義.Xmlプリンター
 
@@ -740,7 +740,7 @@ Public Class mFrmSK5107
             gudt項目Data(I).mintToTxtFlag = 0
         End If
 
-        If intI = 16 Then
+        If intI = C_品番 Then
             gudt項目Data(I).mstrInitFrom = strData(13)
             gudt項目Data(I).mstrInitTo = strData(14).Trim
         Else
@@ -1510,7 +1510,7 @@ Public Class mFrmSK5107
 
         gFrmプリント範囲 = ModSK5107_Main.gFrmプリント範囲
         If gintIni処理店舗 = 99999 Then
-            If gFrmプリント範囲.gudt項目Data(1).mintFlag = 1 Then       '店舗項目あり
+            If gFrmプリント範囲.gudt項目Data(C_店舗).mintFlag = 1 Then       '店舗項目あり
                 gFrmプリント範囲.txt店舗From.Focus()
             Else
                 gFrmプリント範囲.txt年月日From.Focus()
@@ -1770,7 +1770,7 @@ Public Class mFrmSK5107
 
         strWork = ""
 
-        With gudt帳票ヘッダー項目Data(3)
+        With gudt帳票ヘッダー項目Data(C_ヘッダー3)
             strWork = strWork & .mstrHeaderNm1 & ","
             strWork = strWork & .mstrHeaderNm2 & ","
         End With
@@ -1836,7 +1836,7 @@ Public Class mFrmSK5107
                 strWork1 = strWork1 & ","
             End If
 
-            With gudt帳票ヘッダー項目Data(1)
+            With gudt帳票ヘッダー項目Data(C_ヘッダー1)
                 Select Case intKUBN
                     Case 1
                         strWork1 = strWork1 & .mstrHeaderNm1 & ","        '項目名称
@@ -2335,11 +2335,11 @@ Public Class mFrmSK5107
         Dim gFrm集計明細 As Frm集計明細.mFrm集計明細
         gFrm集計明細 = ModSK5107_Main.gFrm集計明細
 
-        If gudt項目Data(19).mintFlag = 0 Then
+        If gudt項目Data(C_季節).mintFlag = 0 Then
         Else
             ' Flag 10 or 11 passes the season codes picked in the list. Otherwise the From/To
             ' boxes are used.
-            If gudt項目Data(19).mintFlag = 10 Or gudt項目Data(19).mintFlag = 11 Then
+            If gudt項目Data(C_季節).mintFlag = 10 Or gudt項目Data(C_季節).mintFlag = 11 Then
                 Call sub季節_範囲_To_集計()
             Else
                 ' From 0 with To at 999 or more means every season, so no condition is set.
@@ -2348,7 +2348,7 @@ Public Class mFrmSK5107
                     gFrm集計明細.gPara基本(29).blnWhereFlag = True
                     ' ToTxtFlag 1 uses From and To as a range. Otherwise only the From value is
                     ' matched.
-                    If gudt項目Data(19).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_季節).mintToTxtFlag = 1 Then
                         gFrm集計明細.gPara基本(29).lngFrom = CLng(gFrmプリント範囲.txt季節From.Text)
                         gFrm集計明細.gPara基本(29).lngTo = CLng(gFrmプリント範囲.txt季節To.Text)
                     Else
@@ -2360,7 +2360,7 @@ Public Class mFrmSK5107
         End If
         StartDate = CLng(Replace(gFrmプリント範囲.txt年月日From.Text, "/", ""))
         endDate = CLng(Replace(gFrmプリント範囲.txt年月日To.Text, "/", ""))
-        If gudt項目Data(20).mintFlag = 1 Then       '日付項目あり
+        If gudt項目Data(C_年月日).mintFlag = 1 Then       '日付項目あり
             ' The full range 0 to 99999999 sets no date condition.
             If StartDate = 0 And endDate >= 99999999 Then
             Else
