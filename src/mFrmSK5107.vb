@@ -615,9 +615,7 @@ Public Class mFrmSK5107
     ''' A check or radio string holds 39 fields: field 0 is ignored, fields 1 to 6 give the group,
     ''' then 8 options of 4 fields each (flag, X, Y, label). CBool accepts "0" and "1".
     ''' </summary>
-    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, intI As Integer)
-        Dim I As Integer
-        I = intI
+    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, I As Integer)
         gudtチェックボックス項目Data(I).mintFlag = CInt(strData(1))
         gudtチェックボックス項目Data(I).mstrGbxNm = strData(2)
         gudtチェックボックス項目Data(I).mintLocationX = CInt(strData(3))
@@ -666,9 +664,7 @@ Public Class mFrmSK5107
         gudtチェックボックス項目Data(I).mstrchkNm8 = strData(38).Trim
     End Sub
 
-    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, intI As Integer)
-        Dim I As Integer
-        I = intI
+    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, I As Integer)
         gudtラジオボックス項目Data(I).mintFlag = CInt(strData(1))
         gudtラジオボックス項目Data(I).mstrGbxNm = strData(2)
         gudtラジオボックス項目Data(I).mintLocationX = CInt(strData(3))
@@ -718,9 +714,7 @@ Public Class mFrmSK5107
         gudtラジオボックス項目Data(I).mstrchkNm8 = strData(38).Trim
     End Sub
 
-    Private Sub sub各項目定義変換処理(ByVal strData() As String, intI As Integer)
-        Dim I As Integer
-        I = intI
+    Private Sub sub各項目定義変換処理(ByVal strData() As String, I As Integer)
         gudt項目Data(I).mstrName = strData(1)
         gudt項目Data(I).mintFlag = CInt(strData(2))
         gudt項目Data(I).mintKey = CInt(strData(3))
@@ -740,7 +734,7 @@ Public Class mFrmSK5107
             gudt項目Data(I).mintToTxtFlag = 0
         End If
 
-        If intI = C_品番 Then
+        If I = C_品番 Then
             gudt項目Data(I).mstrInitFrom = strData(13)
             gudt項目Data(I).mstrInitTo = strData(14).Trim
         Else
@@ -779,9 +773,7 @@ Public Class mFrmSK5107
 
     End Sub
 
-    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, intI As Integer)
-        Dim I As Integer
-        I = intI
+    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, I As Integer)
         gudt帳票ヘッダー項目Data(I).mstrHeaderNm1 = strData(1)
         gudt帳票ヘッダー項目Data(I).mstrHeaderNm2 = strData(2)
         gudt帳票ヘッダー項目Data(I).mstrHeaderNm3 = strData(3)
@@ -1477,8 +1469,6 @@ Public Class mFrmSK5107
     End Function
 
     Public Sub gFrmプリント範囲_TxtIn(e As Integer)
-        Dim intCase As Integer
-        intCase = e
     End Sub
     Public Sub gFrmプリント範囲_ShownGo()
         Dim gFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲     '追加しないと！
@@ -1525,9 +1515,7 @@ Public Class mFrmSK5107
 
     Public Sub gFrmプリント範囲_TxtChg(e As Integer)
         Dim gFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲     '追加しないと！
-        Dim intCase As Integer
         gFrmプリント範囲 = ModSK5107_Main.gFrmプリント範囲
-        intCase = e
 
 
         gFrmプリント範囲 = Nothing
@@ -1535,7 +1523,6 @@ Public Class mFrmSK5107
     End Sub
     Public Sub gFrmプリント範囲_Lost(e As Integer)
         Dim gFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲     '追加しないと！
-        Dim intCase As Integer
         ' The range form reference can be Nothing while forms close, so this handler returns early
         ' then.
         If ModSK5107_Main.gFrmプリント範囲 Is Nothing Then          '添字がNothingになる時があるため、回避
@@ -1547,8 +1534,7 @@ Public Class mFrmSK5107
         If gFrmプリント範囲.mblnChk_Cancel = True Then
             gFrmプリント範囲.mblnChk_Cancel = False     'Ｃａｎｃｅｌチェックスキップ用
         Else
-            intCase = e
-            Select Case intCase
+            Select Case e
                 Case 1
                 Case 2
                 Case 3
@@ -1561,9 +1547,7 @@ Public Class mFrmSK5107
 
     End Sub
     Public Sub gFrmプリント範囲_Rbn1Chg(e As Integer)
-        Dim intCase As Integer
-        intCase = e
-        Select Case intCase
+        Select Case e
             Case 1          '売上額
             Case 2          '売上数
             Case 3          '入荷数
@@ -1574,9 +1558,7 @@ Public Class mFrmSK5107
 
     End Sub
     Public Sub gFrmプリント範囲_Rbn2Chg(e As Integer)
-        Dim intCase As Integer
-        intCase = e
-        Select Case intCase
+        Select Case e
             Case 1          '日
             Case 2          '週
             Case 3          '月
@@ -1586,9 +1568,7 @@ Public Class mFrmSK5107
 
     End Sub
     Public Sub gFrmプリント範囲_Rbn3Chg(e As Integer)
-        Dim intCase As Integer
-        intCase = e
-        Select Case intCase
+        Select Case e
             Case 1          'アイテム
             Case 2          'ブランド
             Case 3          '月間
@@ -1598,9 +1578,7 @@ Public Class mFrmSK5107
 
     End Sub
     Public Sub gFrmプリント範囲_Chk1Chg(e As Integer)
-        Dim intCase As Integer
-        intCase = e
-        Select Case intCase
+        Select Case e
             Case 1
             Case 2
             Case 3
@@ -1611,9 +1589,7 @@ Public Class mFrmSK5107
     End Sub
 
     Public Sub gFrmプリント範囲_Chk2Chg(e As Integer)
-        Dim intCase As Integer
-        intCase = e
-        Select Case intCase
+        Select Case e
             Case 1      '０を印字する
             Case 2      '数量０を印字する
             Case 3
@@ -1627,7 +1603,6 @@ Public Class mFrmSK5107
     ''' season) is loaded at most once per run, since the flags are never reset.
     ''' </summary>
     Public Sub gFrmプリント範囲_Got(e As Integer)
-        Dim intCase As Integer
 
         If gbln表示完了 = False Then Exit Sub
 
@@ -1639,8 +1614,7 @@ Public Class mFrmSK5107
         Dim gFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲     '追加しないと！
         gFrmプリント範囲 = ModSK5107_Main.gFrmプリント範囲
 
-        intCase = e
-        Select Case intCase
+        Select Case e
             Case 102
                 If mblnBumonFree_Get Then Exit Sub
                 Call gFrmプリント範囲.Sub部門自由選択()
@@ -1666,7 +1640,6 @@ Public Class mFrmSK5107
     ''' </summary>
     Private Sub subＣＳＶ書出処理()
 
-        Dim Status As String
         Dim State As Integer
 
         With gobjCommDB
@@ -1688,7 +1661,6 @@ Public Class mFrmSK5107
         gobjCommDB.mstrCSV_Write_Filter = "CSVファイル(*.csv)|*.CSV"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
         gobjCommDB.pfcCSV_Write_Main()
-        Status = gobjCommDB.mstrCSV_Write_File_Name      '書出フラグ
         State = gobjCommDB.mintCSV_Write_Status      '書出フラグ
 
         If State = 0 Then   '書出でＯＫ
@@ -1766,7 +1738,7 @@ Public Class mFrmSK5107
     ''' The second CSV line holds fields 1 and 2 of 帳票ヘッダーC, each followed by a comma.
     ''' </summary>
     Private Function fncCSV_Write_Title() As Boolean
-        Dim data(7), strWork As String
+        Dim strWork As String
 
         strWork = ""
 
@@ -2240,7 +2212,6 @@ Public Class mFrmSK5107
 
 
         gFrmプリント範囲 = Nothing
-        e = 0
     End Sub
 
 
@@ -2503,7 +2474,6 @@ Public Class mFrmSK5107
         gobjCommDB.mstrCSV_Write_Filter = "PDFファイル(*.pdf)|*.PDF"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
         gobjCommDB.pfcCSV_Write_Main()
-        Dim Status As String = gobjCommDB.mstrCSV_Write_File_Name      '書出フラグ
         Dim State As Integer = gobjCommDB.mintCSV_Write_Status      '書出フラグ
 
         If State = 0 Then   '書出でＯＫ
