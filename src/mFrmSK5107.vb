@@ -213,8 +213,6 @@ Public Class mFrmSK5107
     Private Sub FrmSK5107_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
         Dim I As Integer
         If gobjCommDB Is Nothing Then Exit Sub '画面定義エラーで Load 中に閉じた
-        Dim gFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲
-        gFrmプリント範囲 = ModSK5107_Main.gFrmプリント範囲
         AddHandler gFrmプリント範囲.Frmプリント範囲_ShownGo, AddressOf Me.gFrmプリント範囲_ShownGo
         AddHandler gFrmプリント範囲.Frmプリント範囲_Disp_New_Go, AddressOf Me.gFrmプリント範囲_Disp_New_Go
         AddHandler gFrmプリント範囲.Frmプリント範囲_Out, AddressOf Me.gFrmプリント範囲_Out
@@ -381,7 +379,6 @@ Public Class mFrmSK5107
         ' form closes this form and ends the program.
         gFrmプリント範囲.ShowDialog()
         Me.Close()
-        gFrmプリント範囲 = Nothing
 
     End Sub
 
@@ -813,8 +810,6 @@ Public Class mFrmSK5107
         '売上帳票用データ作成
         Dim I, intRow_MAX As Integer
 
-        Dim gFrm集計明細 As Frm集計明細.mFrm集計明細
-        gFrm集計明細 = ModSK5107_Main.gFrm集計明細
 
         '個別キーセット
         intRow_MAX = gFrm集計明細.gudtOutTable_1.Rows.Count
@@ -823,7 +818,6 @@ Public Class mFrmSK5107
             Call subRowData_Sub_Syori(intType, gFrm集計明細.gudtOutTable_1.Rows(I))
         Next
 
-        gFrm集計明細 = Nothing
     End Sub
 
     ''' <summary>
@@ -1102,9 +1096,7 @@ Public Class mFrmSK5107
     ''' unchanged, and the function still returns True, so the build carries on.
     ''' </summary>
     Private Function FncUriage_Get(intType As Integer) As Boolean
-        Dim gFrm集計明細 As Frm集計明細.mFrm集計明細
         FncUriage_Get = True
-        gFrm集計明細 = ModSK5107_Main.gFrm集計明細
         ' subPara_new comes first so that no parameter from an earlier fetch leaks into this one.
         ' The common filters are set after it.
         Call gFrm集計明細.subPara_new()
@@ -1142,7 +1134,6 @@ Public Class mFrmSK5107
             End If
         End If
 
-        gFrm集計明細 = Nothing
 
     End Function
 
@@ -1152,11 +1143,9 @@ Public Class mFrmSK5107
     ''' This function always returns True.
     ''' </summary>
     Private Function FncZaiko_Get(intType As Integer) As Boolean
-        Dim gFrm集計明細 As Frm集計明細.mFrm集計明細
         Dim lngDate As Integer
         lngDate = CInt(Replace(gFrmプリント範囲.txt日付From.Text, "/", ""))
         FncZaiko_Get = True
-        gFrm集計明細 = ModSK5107_Main.gFrm集計明細
         Call gFrm集計明細.subPara_new()
 
         gFrm集計明細.gintDataTableNo = 1
@@ -1201,7 +1190,6 @@ Public Class mFrmSK5107
             End If
         End If
 
-        gFrm集計明細 = Nothing
 
     End Function
 
@@ -1316,8 +1304,6 @@ Public Class mFrmSK5107
         Dim drvMain As DataRowView
         Dim intSDate As Date
 
-        Dim gFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲     '追加しないと！
-        gFrmプリント範囲 = ModSK5107_Main.gFrmプリント範囲
 
         With gobjCommDB
             If .FncGET_MSG(37, 37) = True Then
@@ -1471,15 +1457,12 @@ Public Class mFrmSK5107
     Public Sub gFrmプリント範囲_TxtIn(e As Integer)
     End Sub
     Public Sub gFrmプリント範囲_ShownGo()
-        Dim gFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲     '追加しないと！
-        gFrmプリント範囲 = ModSK5107_Main.gFrmプリント範囲
 
 
         gFrmプリント範囲.CntHP.mcntHP_NAME(0) = gHeaderTitle
         gFrmプリント範囲.CntHP.mcntHP_Disp()
         gFrmプリント範囲.txt店舗From.Focus()
 
-        gFrmプリント範囲 = Nothing
 
     End Sub
     ''' <summary>
@@ -1488,7 +1471,6 @@ Public Class mFrmSK5107
     ''' </summary>
     Public Sub gFrmプリント範囲_Disp_New_Go()
 
-        Dim gFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲
 
         gbln表示完了 = True
         With gobj日付管理
@@ -1498,7 +1480,6 @@ Public Class mFrmSK5107
             .Fnc年月範囲取得()
         End With
 
-        gFrmプリント範囲 = ModSK5107_Main.gFrmプリント範囲
         If gintIni処理店舗 = 99999 Then
             If gFrmプリント範囲.gudt項目Data(C_店舗).mintFlag = 1 Then       '店舗項目あり
                 gFrmプリント範囲.txt店舗From.Focus()
@@ -1510,25 +1491,16 @@ Public Class mFrmSK5107
             gFrmプリント範囲.txt部門From.Focus()
         End If
 
-        gFrmプリント範囲 = Nothing
     End Sub
 
     Public Sub gFrmプリント範囲_TxtChg(e As Integer)
-        Dim gFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲     '追加しないと！
-        gFrmプリント範囲 = ModSK5107_Main.gFrmプリント範囲
-
-
-        gFrmプリント範囲 = Nothing
-
     End Sub
     Public Sub gFrmプリント範囲_Lost(e As Integer)
-        Dim gFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲     '追加しないと！
         ' The range form reference can be Nothing while forms close, so this handler returns early
         ' then.
         If ModSK5107_Main.gFrmプリント範囲 Is Nothing Then          '添字がNothingになる時があるため、回避
             Exit Sub
         End If
-        gFrmプリント範囲 = ModSK5107_Main.gFrmプリント範囲
 
 
         If gFrmプリント範囲.mblnChk_Cancel = True Then
@@ -1543,7 +1515,6 @@ Public Class mFrmSK5107
         End If
         ' The Cancel skip flag is cleared on every path, so it affects only one focus loss.
         gFrmプリント範囲.mblnChk_Cancel = False     'Ｃａｎｃｅｌチェックスキップ用
-        gFrmプリント範囲 = Nothing
 
     End Sub
     Public Sub gFrmプリント範囲_Rbn1Chg(e As Integer)
@@ -1611,8 +1582,6 @@ Public Class mFrmSK5107
         Else
             mintBakGot_e = e
         End If
-        Dim gFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲     '追加しないと！
-        gFrmプリント範囲 = ModSK5107_Main.gFrmプリント範囲
 
         Select Case e
             Case 102
@@ -1630,7 +1599,6 @@ Public Class mFrmSK5107
         End Select
 
 
-        gFrmプリント範囲 = Nothing
 
     End Sub
 
@@ -2076,9 +2044,7 @@ Public Class mFrmSK5107
     Private Sub gFrmプリント範囲_Out(e As Integer)
 
         Dim cntPDF As Integer
-        Dim gFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲
 
-        gFrmプリント範囲 = ModSK5107_Main.gFrmプリント範囲
 
         Dim gWk印刷frm As New mFrmRptPrint
 
@@ -2211,15 +2177,12 @@ Public Class mFrmSK5107
         End Select
 
 
-        gFrmプリント範囲 = Nothing
     End Sub
 
 
     Private Function fnc実行条件チェック() As Boolean
-        Dim gFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲
 
         fnc実行条件チェック = True
-        gFrmプリント範囲 = ModSK5107_Main.gFrmプリント範囲
 
         ' An input error flagged by the range form blocks every output with message 17.
         If gFrmプリント範囲.mblnERR_On Then
@@ -2303,8 +2266,6 @@ Public Class mFrmSK5107
     ''' </summary>
     Private Sub sub集計明細_共通項目作成()
         Dim endDate, StartDate As Long
-        Dim gFrm集計明細 As Frm集計明細.mFrm集計明細
-        gFrm集計明細 = ModSK5107_Main.gFrm集計明細
 
         If gudt項目Data(C_季節).mintFlag = 0 Then
         Else
@@ -2340,7 +2301,6 @@ Public Class mFrmSK5107
                 gFrm集計明細.gPara基本(35).lngTo = endDate
             End If
         End If
-        gFrm集計明細 = Nothing
 
     End Sub
 
@@ -2348,8 +2308,6 @@ Public Class mFrmSK5107
         Dim I, intCNT, intBujyoMAX As Integer
 
         intBujyoMAX = gFrmプリント範囲.gFrm店舗選択.mintTenpo_Max       '条件0=全件
-        Dim gFrm集計明細 As Frm集計明細.mFrm集計明細
-        gFrm集計明細 = ModSK5107_Main.gFrm集計明細
         intCNT = -1
         gFrm集計明細.gPara基本(oraindex集計項目.intTENPO_intTENPO_CD).blnWhereFlag = True
         ReDim gFrm集計明細.mudtTENPO_SET(-1)
@@ -2364,7 +2322,6 @@ Public Class mFrmSK5107
             End If
         Next I
 
-        gFrm集計明細 = Nothing
 
     End Sub
 
@@ -2372,8 +2329,6 @@ Public Class mFrmSK5107
         Dim I, intCNT, intBujyoMAX As Integer
 
         intBujyoMAX = gFrmプリント範囲.gFrm部門選択.mintBumon_Max       '条件0=全件
-        Dim gFrm集計明細 As Frm集計明細.mFrm集計明細
-        gFrm集計明細 = ModSK5107_Main.gFrm集計明細
         intCNT = -1
         gFrm集計明細.gPara基本(oraindex集計項目.intBUMON_BUMON_CD).blnWhereFlag = True
         ReDim gFrm集計明細.mudtBUMON_SET(-1)
@@ -2388,15 +2343,12 @@ Public Class mFrmSK5107
             End If
         Next I
 
-        gFrm集計明細 = Nothing
     End Sub
 
     Private Sub sub仕入先_範囲_To_集計()
         Dim I, intCNT, intBujyoMAX As Integer
 
         intBujyoMAX = gFrmプリント範囲.gFrm仕入選択.mintSiire_Max       '条件0=全件
-        Dim gFrm集計明細 As Frm集計明細.mFrm集計明細
-        gFrm集計明細 = ModSK5107_Main.gFrm集計明細
         intCNT = -1
         gFrm集計明細.gPara基本(oraindex集計項目.intSIIRE_SIIRE_CD).blnWhereFlag = True
         ReDim gFrm集計明細.mudtSIIRE_SET(-1)
@@ -2411,15 +2363,12 @@ Public Class mFrmSK5107
             End If
         Next I
 
-        gFrm集計明細 = Nothing
     End Sub
 
     Private Sub subメーカー_範囲_To_集計()
         Dim I, intCNT, intBujyoMAX As Integer
 
         intBujyoMAX = gFrmプリント範囲.gFrmメーカー選択.mintmaker_Max       '条件0=全件
-        Dim gFrm集計明細 As Frm集計明細.mFrm集計明細
-        gFrm集計明細 = ModSK5107_Main.gFrm集計明細
         intCNT = -1
         gFrm集計明細.gPara基本(oraindex集計項目.intMAKER_MAKER_CD).blnWhereFlag = True
         ReDim gFrm集計明細.mudtMAKER_SET(-1)
@@ -2434,7 +2383,6 @@ Public Class mFrmSK5107
             End If
         Next I
 
-        gFrm集計明細 = Nothing
     End Sub
     ''' <summary>
     ''' Passes the picked season codes as a list. ReDim to -1 empties the array, and the maximum
@@ -2444,8 +2392,6 @@ Public Class mFrmSK5107
         Dim I, intCNT, intBujyoMAX As Integer
 
         intBujyoMAX = gFrmプリント範囲.gFrm季節選択.mintKisetu_Max
-        Dim gFrm集計明細 As Frm集計明細.mFrm集計明細
-        gFrm集計明細 = ModSK5107_Main.gFrm集計明細
         intCNT = -1
         gFrm集計明細.gPara基本(oraindex集計項目.int季節コード_SEASON_CD).blnWhereFlag = True
         ReDim gFrm集計明細.mudtKISETU_SET(-1)
@@ -2460,7 +2406,6 @@ Public Class mFrmSK5107
             End If
         Next I
 
-        gFrm集計明細 = Nothing
     End Sub
 
     ''' <summary>
