@@ -21,12 +21,12 @@ Public Class RptSK5107_Out
     ''' This counts the KUBN 1 rows fetched so far; Detail_Format shades by its parity.
     ''' DataInitialize resets it to 0.
     ''' </summary>
-    Private i As Integer = 1
+    Private mintBumon_Cnt As Integer = 1
     ''' <summary>
     ''' This is read once, when the report object is constructed and before New runs. gdtbMain must
     ''' already be filled by then, and rows added to it afterwards are not printed.
     ''' </summary>
-    Private mintDitailMax As Integer = gdtbMain.Rows.Count
+    Private mintDetailMax As Integer = gdtbMain.Rows.Count
     Private Row_M As DataRow   'データロウクラス
     Private intKUBN As Integer
 
@@ -165,7 +165,7 @@ Public Class RptSK5107_Out
 
         ' This must stay after the call to sub検索条件設定処理 and before the first fetch. The department
         ' counter has to start at 0 so the first KUBN 1 row lifts it to 1.
-        i = 0
+        mintBumon_Cnt = 0
 
         '帳票タイトルの設定
         Fields("TITLE").Value = gHeaderTitle           '帳票タイトル(表題)
@@ -177,7 +177,7 @@ Public Class RptSK5107_Out
         Fields("HDATE").Value = Format(Now, "印字日時 : yyyy年MM月dd日 HH:mm:ss")
 
         '未出力数をセット()
-        gcntFP.mcntFPintPbar(0) = mintDitailMax
+        gcntFP.mcntFPintPbar(0) = mintDetailMax
 
     End Sub
 
@@ -185,10 +185,10 @@ Public Class RptSK5107_Out
     ''' This supplies one gdtbMain row per call. Each row is one line of a department block, and its
     ''' KUBN decides the caption and the format.
     ''' </summary>
-    Private Sub RptSK5107_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
+    Private Sub RptSK5107_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
         ' When gdtbMain has no rows, EOF is set on the first call and the detail section prints
         ' nothing.
-        If mintI > mintDitailMax - 1 Then
+        If mintI > mintDetailMax - 1 Then
             eArgs.EOF = True
             Exit Sub
         End If
@@ -212,7 +212,7 @@ Public Class RptSK5107_Out
                 ' This is raised before this row's Detail_Format runs. The KUBN 1 row and every
                 ' row after it, up to the next KUBN 1 row, therefore share one shade, and the
                 ' shading alternates per department rather than per line.
-                i = i + 1
+                mintBumon_Cnt = mintBumon_Cnt + 1
             Case 2
                 Fields("KUBN").Value = gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm2
                 Fields("BUMON").Value = ""
@@ -367,9 +367,9 @@ Public Class RptSK5107_Out
     ''' </summary>
     Private Sub Detail_Format(ByVal sender As Object, ByVal eArgs As System.EventArgs) Handles Detail.Format
 
-        ' i is the department count, not the line count. The first department has i = 1 and prints
-        ' White, the second has i = 2 and prints WhiteSmoke, and so on.
-        If (i Mod 2) = 0 Then
+        ' The count is of departments, not lines. The first department has 1 and prints White, the
+        ' second has 2 and prints WhiteSmoke, and so on.
+        If (mintBumon_Cnt Mod 2) = 0 Then
             Detail.BackColor = System.Drawing.Color.WhiteSmoke
         Else
             Detail.BackColor = System.Drawing.Color.White
@@ -487,12 +487,10 @@ Public Class RptSK5107_Out
         Dim drv As DataRowView
         Dim strSort As String = " POSY "
         Dim intTitleLine As Integer
-        ' This local i shadows the field i that drives the row shading, so the store loop below
-        ' does not touch the shading counter.
         Dim i As Integer
         Dim intMax As Integer
 
-        subdtbTilet_New_Set(dtbTitle_1)
+        subdtbTitle_New_Set(dtbTitle_1)
 
 
         intTitleLine = -1
@@ -677,7 +675,7 @@ Public Class RptSK5107_Out
     ''' <summary>
     ''' This adds the five columns of the condition table and their defaults to a fresh table.
     ''' </summary>
-    Private Sub subdtbTilet_New_Set(ByRef dtbtitle As DataTable)
+    Private Sub subdtbTitle_New_Set(ByRef dtbtitle As DataTable)
 
         dtbtitle.Clear()
         'カラムヘッダ設定

@@ -1143,8 +1143,8 @@ Public Class mFrmSK5107
     ''' This function always returns True.
     ''' </summary>
     Private Function FncZaiko_Get(intType As Integer) As Boolean
-        Dim lngDate As Integer
-        lngDate = CInt(Replace(gFrmプリント範囲.txt日付From.Text, "/", ""))
+        Dim intDate As Integer
+        intDate = CInt(Replace(gFrmプリント範囲.txt日付From.Text, "/", ""))
         FncZaiko_Get = True
         Call gFrm集計明細.subPara_new()
 
@@ -1158,8 +1158,8 @@ Public Class mFrmSK5107
         gFrm集計明細.gPara基本(6).intGroup = 1
 
         gFrm集計明細.gPara基本(1).blnWhereFlag = False
-        gFrm集計明細.gPara基本(1).lngFrom = lngDate
-        gFrm集計明細.gPara基本(1).lngTo = lngDate
+        gFrm集計明細.gPara基本(1).lngFrom = intDate
+        gFrm集計明細.gPara基本(1).lngTo = intDate
         gFrm集計明細.gPara基本(3).blnWhereFlag = True
         gFrm集計明細.gPara基本(3).lngFrom = 0
         gFrm集計明細.gPara基本(3).lngTo = 299
@@ -1302,7 +1302,7 @@ Public Class mFrmSK5107
         Dim dtbWork As DataTable
         Dim dvwMain As DataView
         Dim drvMain As DataRowView
-        Dim intSDate As Date
+        Dim dtSDate As Date
 
 
         With gobjCommDB
@@ -1371,10 +1371,10 @@ Public Class mFrmSK5107
             gintInS_Date = CInt(Replace(gFrmプリント範囲.txt日付From.Text, "/", ""))
             ' The custom format inserts slashes into the 8-digit yyyyMMdd number so that CDate can
             ' parse it.
-            intSDate = CDate(Format(gintInS_Date, "0000/00/00"))
+            dtSDate = CDate(Format(gintInS_Date, "0000/00/00"))
             ' Going through Date lets the 7-day step cross month and year ends. Subtracting 7 from
             ' the yyyyMMdd integer would give invalid days early in a month.
-            gintInS_Date = CInt(Format(intSDate.AddDays(-7), "yyyyMMdd"))
+            gintInS_Date = CInt(Format(dtSDate.AddDays(-7), "yyyyMMdd"))
             gobj日付管理.mintStartDate = gintInS_Date
             gobj日付管理.mintEndDate = gintInS_Date
 
@@ -1403,7 +1403,7 @@ Public Class mFrmSK5107
             gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
             gFrmプリント範囲.CntFP.Refresh()
 
-            Fncデータ取得実行 = FncDateTable_SubToMain()
+            Fncデータ取得実行 = FncDataTable_SubToMain()
         End If
 
 
@@ -1879,7 +1879,7 @@ Public Class mFrmSK5107
         gdtbMain.Columns("BUMON").DefaultValue = 0
         dColumn(1) = gdtbMain.Columns.Add("KUBN", GetType(Integer))       '区分
         gdtbMain.Columns("KUBN").DefaultValue = 0
-        ' The key (BUMON, KUBN) is what FncDateTable_SubToMain finds rows by.
+        ' The key (BUMON, KUBN) is what FncDataTable_SubToMain finds rows by.
         gdtbMain.PrimaryKey = dColumn
 
         gdtbMain.Columns.Add("TENPO01", GetType(Decimal))               '店舗１
@@ -1967,12 +1967,12 @@ Public Class mFrmSK5107
     ''' KUBN row. Sub rows for item 9999 find no main row and are skipped. This function always
     ''' returns True.
     ''' </summary>
-    Private Function FncDateTable_SubToMain() As Boolean
+    Private Function FncDataTable_SubToMain() As Boolean
         Dim I, J, intBUMON, intTENPO, intTENPO_POSI As Integer
         Dim RowKey(1) As Object
         Dim dRow, dRowMain As DataRow
         Dim strTenpo As String
-        FncDateTable_SubToMain = True
+        FncDataTable_SubToMain = True
 
         For I = 0 To gdtbSub.Rows.Count - 1
             dRow = gdtbSub.Rows(I)
