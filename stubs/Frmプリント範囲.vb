@@ -117,8 +117,8 @@ Namespace Frmプリント範囲
             AddHandler CntFP.FkeyClick, AddressOf subFkey_Go
             lbl年月.Visible = False
             For I As Integer = 1 To 23
-                mtxtFrom(I) = sub項目作成(I, "From")
-                mtxtTo(I) = sub項目作成(I, "To")
+                mtxtFrom(I) = fnc項目作成(I, "From")
+                mtxtTo(I) = fnc項目作成(I, "To")
                 mlbl項目(I) = New Label With {.Visible = False, .AutoSize = True}
                 mbtn選択(I) = New Button With {.Visible = False, .Tag = I, .Width = 160}
                 AddHandler mbtn選択(I).Enter, AddressOf sub選択_Enter
@@ -127,7 +127,7 @@ Namespace Frmプリント範囲
             Next
         End Sub
 
-        Private Function sub項目作成(intI As Integer, strFromTo As String) As NnsTextBox.NnsTextBox
+        Private Function fnc項目作成(intI As Integer, strFromTo As String) As NnsTextBox.NnsTextBox
             Dim txt As New NnsTextBox.NnsTextBox With {.Visible = False, .Tag = intI, .Width = 100}
             Me.GetType.GetField("txt" & mstr項目名(intI) & strFromTo).SetValue(Me, txt)
             AddHandler txt.Enter, Sub(s, e) sub項目_Got(intI)
