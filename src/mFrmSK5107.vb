@@ -810,7 +810,6 @@ Public Class mFrmSK5107
         '売上帳票用データ作成
         Dim I, intRow_MAX As Integer
 
-
         '個別キーセット
         intRow_MAX = gFrm集計明細.gudtOutTable_1.Rows.Count
 
@@ -1134,7 +1133,6 @@ Public Class mFrmSK5107
             End If
         End If
 
-
     End Function
 
     ''' <summary>
@@ -1189,7 +1187,6 @@ Public Class mFrmSK5107
                 Call subdtbData_To_dtbSUB_URIAGE(intType)
             End If
         End If
-
 
     End Function
 
@@ -1303,7 +1300,6 @@ Public Class mFrmSK5107
         Dim dvwMain As DataView
         Dim drvMain As DataRowView
         Dim dtSDate As Date
-
 
         With gobjCommDB
             If .FncGET_MSG(37, 37) = True Then
@@ -1463,14 +1459,12 @@ Public Class mFrmSK5107
         gFrmプリント範囲.CntHP.mcntHP_Disp()
         gFrmプリント範囲.txt店舗From.Focus()
 
-
     End Sub
     ''' <summary>
     ''' Resets the date manager to the start date. When gintIni処理店舗 is 99999 and the store item is
     ''' hidden, the store list opens for free selection. Any other value starts at the item field.
     ''' </summary>
     Public Sub gFrmプリント範囲_Disp_New_Go()
-
 
         gbln表示完了 = True
         With gobj日付管理
@@ -1597,8 +1591,6 @@ Public Class mFrmSK5107
                 Call gFrmプリント範囲.Sub季節自由選択()
                 mblnkisetFree_Get = True
         End Select
-
-
 
     End Sub
 
@@ -2045,7 +2037,6 @@ Public Class mFrmSK5107
 
         Dim cntPDF As Integer
 
-
         Dim gWk印刷frm As New mFrmRptPrint
 
         With gFrmプリント範囲
@@ -2175,7 +2166,6 @@ Public Class mFrmSK5107
                     End If
                 End If
         End Select
-
 
     End Sub
 
@@ -2321,7 +2311,6 @@ Public Class mFrmSK5107
                 gFrm集計明細.mudtTENPO_SET(intCNT) = gFrmプリント範囲.gFrm店舗選択.mudtTENPO_SET(I).intCd
             End If
         Next I
-
 
     End Sub
 
